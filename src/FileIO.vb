@@ -21,12 +21,17 @@ Friend NotInheritable Class FileIO
 
 #Region "API FUNCTIONS"
 
-    Friend Declare Auto Function CreateFile Lib "kernel32" (ByVal lpFileName As String, ByVal dwDesiredAccess As UInteger, _
+    ''' <summary>
+    ''' DllImport rather than Declare: Declare passes a String by reference, which fails for Nothing.
+    ''' </summary>
+    <DllImport("kernel32", CharSet:=CharSet.Auto)> _
+    Friend Shared Function CreateFile(ByVal lpFileName As String, ByVal dwDesiredAccess As UInteger, _
         ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As IntPtr, ByVal dwCreationDisposition As Integer, _
         ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As SafeFileHandle
+    End Function
 
     Friend Declare Auto Function CreateEvent Lib "kernel32" (ByVal lpEventAttributes As IntPtr, ByVal bManualReset As Boolean, _
-        ByVal bInitialState As Boolean, ByVal lpName As String) As IntPtr
+        ByVal bInitialState As Boolean, ByVal lpName As IntPtr) As IntPtr
 
     Friend Declare Function ReadFile Lib "kernel32" (ByVal hFile As SafeFileHandle, ByVal lpBuffer As IntPtr, _
         ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As IntPtr) As Boolean

@@ -177,7 +177,7 @@ Friend Class Hid
         Friend Sub Read(ByVal hidHandle As SafeFileHandle, ByVal readHandle As SafeFileHandle, ByVal writeHandle As SafeFileHandle, _
                         ByRef myDeviceDetected As Boolean, ByRef readBuffer() As Byte, ByRef success As Boolean)
 
-            Dim eventObject As IntPtr = FileIO.CreateEvent(IntPtr.Zero, True, False, Nothing)
+            Dim eventObject As IntPtr = FileIO.CreateEvent(IntPtr.Zero, True, False, IntPtr.Zero)
             Dim overlapped As New NativeOverlapped
             overlapped.EventHandle = eventObject
 

@@ -61,7 +61,7 @@ static struct { int used, manual, signalled; } events[MAX_EVENTS];
 static int device_of(HANDLE h)
 {
     int dev = (int)(h & 3);
-    return (h >= FILE_BASE && h != INVALID_HANDLE_VALUE && (dev == 1 || dev == 2)) ? dev : 0;
+    return (h >= FILE_BASE && (dev == 1 || dev == 2)) ? dev : 0;
 }
 
 static uint16_t board_pid(void)

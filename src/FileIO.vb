@@ -15,7 +15,6 @@ Friend NotInheritable Class FileIO
 #Region "DEFINES / DECLARATIONS / GLOBALS"
 
     Friend Const WAIT_OBJECT_0 As Integer = 0
-    Friend Const WAIT_TIMEOUT As Integer = &H102
 
 #End Region
 

@@ -107,6 +107,13 @@ Partial Friend Class FrmMain
                     FrmMy.myDeviceDetected = False
                     FrmMy.myDeviceOpened = False
                     FrmMy.Chk_LED0.Enabled = False
+                    FrmMy.Chk_LED1.Enabled = False
+                    FrmMy.Chk_LED2.Enabled = False
+                    FrmMy.Chk_LED3.Enabled = False
+                    FrmMy.Chk_LED4.Enabled = False
+                    FrmMy.Chk_LED5.Enabled = False
+                    FrmMy.Chk_LED6.Enabled = False
+                    FrmMy.Chk_LED7.Enabled = False
                 End If
 
             End If
@@ -228,7 +235,10 @@ Partial Friend Class FrmMain
         Try
 
             ' Cleared first so that a failed or repeated search never leaves an earlier True in
-            ' place.
+            ' place, and the handles and notification registration of an earlier search are
+            ' released before they are replaced.
+            myDeviceOpened = False
+            Shutdown()
             myDeviceDetected = False
             Dim VendorID As Integer = &H1FC9   '8137
             Dim ProductID As Integer = &H3   '3

@@ -29,6 +29,7 @@ typedef struct { uint32_t d1; uint16_t d2, d3; uint8_t d4[8]; } GUID;
 #define FILE_BASE 0x10000 /* file handles: FILE_BASE + (serial << 2) + device number (1 or 2) */
 #define EVENT_BASE 0x8000 /* event handles: EVENT_BASE + slot */
 #define MAX_EVENTS 16
+#define MAX_NOTIFICATIONS 64 /* registrations that may be live at once */
 
 typedef struct { uint32_t Size; uint16_t VendorID, ProductID, VersionNumber; } HIDD_ATTRIBUTES;
 typedef struct {
@@ -56,6 +57,7 @@ static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;
 static unsigned file_serial, notifications;
 static uint8_t board_leds;
 static struct { int used, manual, signalled; } events[MAX_EVENTS];
+static HANDLE live_notifications[MAX_NOTIFICATIONS];
 
 /* The board's device, 1 or 2, that a file handle stands for; 0 for no file handle. */
 static int device_of(HANDLE h)
@@ -248,10 +250,21 @@ HANDLE RegisterDeviceNotification(HANDLE window, const DEV_BROADCAST_DEVICEINTER
 {
     (void)flags;
     if (!window || filter->devicetype != DBT_DEVTYP_DEVICEINTERFACE) return 0;
+    HANDLE h = 0;
     pthread_mutex_lock(&lock);
-    HANDLE h = 0x9000 + ++notifications;
+    for (int i = 0; i < MAX_NOTIFICATIONS && !h; i++)
+        if (!live_notifications[i]) h = live_notifications[i] = 0x9000 + ++notifications;
     pthread_mutex_unlock(&lock);
     return h;
 }
 
-BOOL UnregisterDeviceNotification(HANDLE h) { return h > 0x9000 && h <= 0x9000 + notifications; }
+/* A handle that was never given, or was unregistered already, is refused, as on Windows. */
+BOOL UnregisterDeviceNotification(HANDLE h)
+{
+    BOOL found = 0;
+    pthread_mutex_lock(&lock);
+    for (int i = 0; i < MAX_NOTIFICATIONS && h && !found; i++)
+        if (live_notifications[i] == h) live_notifications[i] = 0, found = 1;
+    pthread_mutex_unlock(&lock);
+    return found;
+}

@@ -1,6 +1,7 @@
 #Region "Imports"
 
 
+Imports Microsoft.Win32.SafeHandles
 Imports System.Reflection
 Imports System.Runtime.InteropServices
 
@@ -55,6 +56,18 @@ Public Class FrmMainTests
         Return Message.Create(IntPtr.Zero, &H219, New IntPtr(wParam), buffer)
     End Function
 
+    ''' <summary>
+    ''' The stand-in's user32, to learn whether a notification handle is still registered.
+    ''' </summary>
+    Private Declare Function UnregisterDeviceNotification Lib "user32.dll" (ByVal Handle As IntPtr) As Boolean
+
+    ''' <summary>
+    ''' The device, read and write handles, in that order.
+    ''' </summary>
+    Private Shared Function FileHandles(ByVal form As FrmMain) As SafeFileHandle()
+        Return New String() {"hidHandle", "readHandle", "writeHandle"}.Select(Function(name) CType(PrivateField(form, name), SafeFileHandle)).ToArray()
+    End Function
+
     Private Shared Sub SendToWndProc(ByVal form As FrmMain, ByVal m As Message)
         GetType(FrmMain).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {m})
     End Sub
@@ -69,6 +82,13 @@ Public Class FrmMainTests
 
         Assert.Equal(New Object() {"  Product ID = 3", "  Vendor ID= 1FC9", "Device detected:"}, form.Lst_ID.Items.Cast(Of Object).ToArray())
         Assert.True(form.Chk_LED0.Enabled And form.Chk_LED7.Enabled)
+
+        ' A second search releases the handles and the registration of the first.
+        Dim firstHandles() As SafeFileHandle = FileHandles(form)
+        Dim firstRegistration As IntPtr = CType(PrivateField(form, "deviceNotificationHandle"), IntPtr)
+        form.cmdFindDevice.PerformClick()
+        Assert.True(firstHandles.All(Function(handle) handle.IsClosed))
+        Assert.False(UnregisterDeviceNotification(firstRegistration))
         form.Close()
     End Sub
 
@@ -116,7 +136,7 @@ Public Class FrmMainTests
 
         SendToWndProc(form, Broadcast(&H8004, 5, path))
         Assert.Equal("My device removed.", form.Lst_ID.Items(0))
-        Assert.False(form.Chk_LED0.Enabled)
+        Assert.True(form.GB_LED.Controls.Cast(Of Control).All(Function(box) Not box.Enabled))
         form.Close()
     End Sub
 
@@ -126,9 +146,7 @@ Public Class FrmMainTests
 
         form.Close()
 
-        For Each name As String In New String() {"hidHandle", "readHandle", "writeHandle"}
-            Assert.True(CType(PrivateField(form, name), Microsoft.Win32.SafeHandles.SafeFileHandle).IsClosed, name)
-        Next
+        Assert.True(FileHandles(form).All(Function(handle) handle.IsClosed))
     End Sub
 
 #End Region

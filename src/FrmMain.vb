@@ -370,34 +370,34 @@ Partial Friend Class FrmMain
     ''' the report.
     ''' </summary>
     Private Function GetLEDDat() As Integer
-        Dim mydaat As Integer
+        Dim ledData As Integer
         If Chk_LED0.Checked = True Then
-            mydaat = 1
+            ledData = 1
         Else
-            mydaat = 0
+            ledData = 0
         End If
         If Chk_LED1.Checked = True Then
-            mydaat = mydaat Or &H2
+            ledData = ledData Or &H2
         End If
         If Chk_LED2.Checked = True Then
-            mydaat = mydaat Or &H4
+            ledData = ledData Or &H4
         End If
         If Chk_LED3.Checked = True Then
-            mydaat = mydaat Or &H8
+            ledData = ledData Or &H8
         End If
         If Chk_LED4.Checked = True Then
-            mydaat = mydaat Or &H10
+            ledData = ledData Or &H10
         End If
         If Chk_LED5.Checked = True Then
-            mydaat = mydaat Or &H20
+            ledData = ledData Or &H20
         End If
         If Chk_LED6.Checked = True Then
-            mydaat = mydaat Or &H40
+            ledData = ledData Or &H40
         End If
         If Chk_LED7.Checked = True Then
-            mydaat = mydaat Or &H80
+            ledData = ledData Or &H80
         End If
-        Return mydaat
+        Return ledData
     End Function
 
     ''' <summary>
@@ -454,8 +454,8 @@ Partial Friend Class FrmMain
                 Array.Resize(inputReport, CType((MyHid.Capabilities.InputReportByteLength), Integer))
 
 
-                Dim inputReport1 As Hid.InputReportViaInterruptTransfer = New Hid.InputReportViaInterruptTransfer
-                Dim Worker As New ReadInputReportDelegate(AddressOf inputReport1.Read)
+                Dim inputReportProtocol As Hid.InputReportViaInterruptTransfer = New Hid.InputReportViaInterruptTransfer
+                Dim Worker As New ReadInputReportDelegate(AddressOf inputReportProtocol.Read)
 
                 ' Worker is passed as the state so that GetInputReportData can call EndInvoke on
                 ' it. The ByRef values given here are not written back into this method's locals.

@@ -413,7 +413,7 @@ Partial Friend Class FrmMain
 
                 ' The length comes from the device capabilities and includes the report ID byte at
                 ' index 0. The LED byte goes at index 1, so the length must be at least 2.
-                Array.Resize(outReport, CType(MyHid.Capabilities.OutputReportByteLength, Integer))
+                Array.Resize(outReport, MyHid.Capabilities.OutputReportByteLength)
 
                 '   Report ID
                 outReport(0) = &H0
@@ -425,10 +425,8 @@ Partial Friend Class FrmMain
                 'Pass the appropriate handle for the output report protocol; 
                 'for example, to use the control pipe Endpoint Zero, 
                 'you would pass hidHandle. Otherwise, pass the writeHandle.
-                Dim Result As Boolean
-
                 Dim outputReportProtocol As Hid.OutputReportViaInterruptTransfer = New Hid.OutputReportViaInterruptTransfer
-                Result = outputReportProtocol.Write(outReport, writeHandle)
+                outputReportProtocol.Write(outReport, writeHandle)
 
             Else
                 Lst_ID.Items.Insert(0, "The HID doesn't have an Output report.")
@@ -451,7 +449,7 @@ Partial Friend Class FrmMain
             If (MyHid.Capabilities.InputReportByteLength > 0) Then
 
                 'Set the size of the Input report buffer.
-                Array.Resize(inputReport, CType((MyHid.Capabilities.InputReportByteLength), Integer))
+                Array.Resize(inputReport, MyHid.Capabilities.InputReportByteLength)
 
 
                 Dim inputReportProtocol As Hid.InputReportViaInterruptTransfer = New Hid.InputReportViaInterruptTransfer
@@ -730,10 +728,7 @@ Partial Friend Class FrmMain
             ' Skips the display while the value is still the 256 sentinel. For example, a received
             ' &H5A shows "5A " and lights lamps 1, 3, 4 and 6.
             If InputReportData < &H100 Then
-                Dim DataString As String
-                DataString = String.Format("{0:X2} ", InputReportData)
-
-                Txt_ReadData.Text = DataString
+                Txt_ReadData.Text = String.Format("{0:X2} ", InputReportData)
                 Pnl_Display(InputReportData)
 
             End If
